@@ -1,0 +1,56 @@
+Partial Class Form1
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents FileFToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LoadToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SaveToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents WriteToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ExitToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LinkHToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ConnectToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HelpHToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AboutToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents GroupBox_Volume As System.Windows.Forms.GroupBox
+    Friend WithEvents Button_Vol_M As System.Windows.Forms.Button
+    Friend WithEvents Button_Vol_P As System.Windows.Forms.Button
+    Friend WithEvents Button_Mute As System.Windows.Forms.Button
+    Friend WithEvents Label_dB_r As System.Windows.Forms.Label
+    Friend WithEvents Label_dB_l As System.Windows.Forms.Label
+    Friend WithEvents LAB_Vol_R_Value As System.Windows.Forms.Label
+    Friend WithEvents LAB_Vol_L_Value As System.Windows.Forms.Label
+    Friend WithEvents Label_R As System.Windows.Forms.Label
+    Friend WithEvents Label_L As System.Windows.Forms.Label
+    Friend WithEvents TrackBar_VolumeL As System.Windows.Forms.TrackBar
+    Friend WithEvents TrackBar_VolumeR As System.Windows.Forms.TrackBar
+    Friend WithEvents GroupBox_Phase As System.Windows.Forms.GroupBox
+    Friend WithEvents VScrollBar_Phase As System.Windows.Forms.VScrollBar
+    Friend WithEvents Label_Degree As System.Windows.Forms.Label
+    Friend WithEvents LAB_Phase_Value As System.Windows.Forms.Label
+    Friend WithEvents GroupBox_ExternalTrigger As System.Windows.Forms.GroupBox
+    Friend WithEvents CheckBox_Trigger As System.Windows.Forms.CheckBox
+    Friend WithEvents GroupBox_Subsonic As System.Windows.Forms.GroupBox
+    Friend WithEvents TrackBar_Subsonic As System.Windows.Forms.TrackBar
+    Friend WithEvents Label_freq_s As System.Windows.Forms.Label
+    Friend WithEvents Label_Hz_s As System.Windows.Forms.Label
+    Friend WithEvents LAB_Subsonic_Freq As System.Windows.Forms.Label
+    Friend WithEvents Button_Subsonic As System.Windows.Forms.Button
+    Friend WithEvents GroupBox_Filter As System.Windows.Forms.GroupBox
+    Friend WithEvents Label_slope As System.Windows.Forms.Label
+    Friend WithEvents Label_freq_c As System.Windows.Forms.Label
+    Friend WithEvents Label_Hz_c As System.Windows.Forms.Label
+    Friend WithEvents VScrollBar_Slpoe As System.Windows.Forms.VScrollBar
+    Friend WithEvents LAB_Crossover_Freq As System.Windows.Forms.Label
+    Friend WithEvents LAB_Crossover_Slope As System.Windows.Forms.Label
+    Friend WithEvents TrackBar_Crossover As System.Windows.Forms.TrackBar
+    Friend WithEvents Button_Crossover As System.Windows.Forms.Button
+    Friend WithEvents GroupBox_Memory As System.Windows.Forms.GroupBox
+    Friend WithEvents Button_Recall As System.Windows.Forms.Button
+    Friend WithEvents Button_Store As System.Windows.Forms.Button
+    Friend WithEvents RadioButton_Mem4 As System.Windows.Forms.RadioButton
+    Friend WithEvents RadioButton_Mem3 As System.Windows.Forms.RadioButton
+    Friend WithEvents RadioButton_Mem2 As System.Windows.Forms.RadioButton
+    Friend WithEvents RadioButton_Mem1 As System.Windows.Forms.RadioButton
+    Friend WithEvents GroupBox_EqMode As System.Windows.Forms.GroupBox
+End Class
