@@ -1,7 +1,6 @@
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    Public Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Long)
     ''' <summary>
     ''' Sends a short command frame: header byte &amp;H23, then the device byte, then the command
     ''' byte. After the exchange it blocks the UI thread for 150 ms before returning, which also

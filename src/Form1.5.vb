@@ -483,7 +483,7 @@ Partial Public Class Form1
 
                     ' Skip over cbsize (4 bytes) to get the address of the devicePathName.
 
-                    Dim pdevicePathName As IntPtr = New IntPtr(DetailDataBuffer.ToInt32 + 4)
+                    Dim pdevicePathName As IntPtr = New IntPtr(DetailDataBuffer.ToInt64 + 4)
 
                     ' Get the String containing the devicePathName.
 
