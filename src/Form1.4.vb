@@ -295,7 +295,7 @@ Partial Public Class Form1
     End Function
 
     ''' <summary>
-    ''' Derives the band range headFreq..tailFreq from the settings in Udata. Udata(2) and Udata(3)
+    ''' Derives the band range freq_head..freq_tail from the settings in Udata. Udata(2) and Udata(3)
     ''' feed the subsonic conversion, and Udata(4) selects how Udata(5) is used through the filter
     ''' conversion. It must run after Udata is filled, as LoadToolStripMenuItem_Click does before
     ''' All_Frame_Display.
@@ -303,22 +303,22 @@ Partial Public Class Form1
     Private Sub Set_EQ_Freq_Index()
 
         ' The defaults 0 and 29 (&H1D) remain for any end that neither branch below replaces.
-        headFreq = 0
-        tailFreq = &H1D
+        freq_head = 0
+        freq_tail = &H1D
 
         If Udata(4) = &H1 Then
             ' Selector 1 moves the upper end. For example, Udata(5) = 100 converts to 530, which
-            ' is index 15, so tailFreq becomes 13. Since Udata(4) is 1 here, the conversion never
+            ' is index 15, so freq_tail becomes 13. Since Udata(4) is 1 here, the conversion never
             ' sees a zero switch.
-            tailFreq = Set_Freq_Index(Tranfer_filter_Frequency(Udata(4), Udata(5))) - 2
+            freq_tail = Set_Freq_Index(Tranfer_filter_Frequency(Udata(4), Udata(5))) - 2
         End If
 
         ' Selector 2 takes the lower end from the filter setting. Any other selector, including 1,
-        ' takes headFreq from the subsonic pair, so selector 1 ends up setting both ends.
+        ' takes freq_head from the subsonic pair, so selector 1 ends up setting both ends.
         If Udata(4) = &H2 Then
-            headFreq = Set_Freq_Index(Tranfer_filter_Frequency(Udata(4), Udata(5)))
+            freq_head = Set_Freq_Index(Tranfer_filter_Frequency(Udata(4), Udata(5)))
         Else
-            headFreq = Set_Freq_Index(Tranfer_Subsonic_Frequency(Udata(2), Udata(3)))
+            freq_head = Set_Freq_Index(Tranfer_Subsonic_Frequency(Udata(2), Udata(3)))
         End If
     End Sub
 
@@ -577,7 +577,7 @@ Partial Public Class Form1
                         Eq_Gain_Backup(i) = Eq_Gain(i)
                     Next
                 End If
-                ' headFreq and tailFreq depend on Udata(2) to Udata(5), so they are recomputed
+                ' freq_head and freq_tail depend on Udata(2) to Udata(5), so they are recomputed
                 ' before the display is redrawn.
                 Set_EQ_Freq_Index()
                 All_Frame_Display()

@@ -195,7 +195,7 @@ Partial Public Class Form1
                     ElseIf readBuffer(2) = M_Command.COM_TRIGGER Then
 
                         trg_status = readBuffer(4)
-                        MyMarshalToForm("Display_Trigger_Status", Udata(9))
+                        MyMarshalToForm("Set_Trigger_Status", Udata(9))
 
                     ElseIf readBuffer(2) = M_Command.COM_MEMORY Then
 
