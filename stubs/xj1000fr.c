@@ -313,9 +313,14 @@ int HidP_GetCaps(void *data, HIDP_CAPS *caps)
 
 int HidP_GetValueCaps(int type, void *caps, int *length, void *data) { *length = 0; return STATUS_OK; }
 int HidD_GetNumInputBuffers(intptr_t device, int *buffers) { *buffers = QMAX; return 1; }
-/* The unit sends only reports the program has asked for and counted, so there is nothing stale
-   to drop: dropping one would leave the program waiting for it. */
-int HidD_FlushQueue(intptr_t device) { return 1; }
+/* Drops the input reports not yet read: a handle opened now sees only what comes after. */
+int HidD_FlushQueue(intptr_t device)
+{
+    pthread_mutex_lock(&mu);
+    qhead = qcount = 0;
+    pthread_mutex_unlock(&mu);
+    return 1;
+}
 
 /* ---- setupapi.dll ---- */
 void *SetupDiGetClassDevs(const unsigned char *guid, void *enumerator, void *parent, int flags) { return (void *)0x5E7; }

@@ -22,6 +22,11 @@ Module TestHelpers
 
     ''' <summary>Opens a window on a thread of its own, answering what its start shows.</summary>
     Function Open(ByRef said As String) As XJ1000FR.Form1
+        For Each left As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+            Finish(left)
+        Next
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
         Dim f As XJ1000FR.Form1 = Nothing
         Dim shown As Boolean
         Dim ui As New Thread(Sub()
@@ -142,7 +147,8 @@ Module TestHelpers
         Return AnswerUntil(Function() run.IsCompleted, reply)
     End Function
 
-    Private Function AnswerUntil(ByVal done As Func(Of Boolean), ByVal reply As Action(Of Form)) As String
+    ''' <summary>Answers what opens, as Answer does, until done.</summary>
+    Function AnswerUntil(ByVal done As Func(Of Boolean), ByVal reply As Action(Of Form)) As String
         Dim shown As String = Nothing
         Dim answered As New List(Of Form)
         Pump(Function()
