@@ -603,9 +603,9 @@ Partial Public Class Form1
         If myDeviceDetected = True Then Port_Ready = True
 
         If Port_Ready Then
-            ' Adding 36 holds back Timer1_Tick's poll, which is sent only when the counter is
-            ' zero.
-            ReportInCounter = ReportInCounter + 36
+            ' Setting 36 holds back Timer1_Tick's poll, which is sent only when the counter is
+            ' zero. FindTheHid has flushed any reply still counted, so the count starts afresh.
+            ReportInCounter = 36
             Send_Data_Command(&HFF, &H47, 4, &HFF) 'Download All 
             Sleep(50)
         End If

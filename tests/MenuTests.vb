@@ -78,9 +78,6 @@ Public Class MenuTests
         Assert.Equal("21", rows(4).Split(" "c)(0))
         Dim said As String = Answer(f, AddressOf MenuItemOf(f, "LoadToolStripMenuItem").PerformClick, FileName(path))
         Assert.Equal("Successfully loaded file .", said)
-        ' The poll answer pending at the click was flushed, so one read still waits out its 3 s.
-        Threading.Thread.Sleep(4000)
-        Answer(f, AddressOf MenuItemOf(f, "ConnectToolStripMenuItem").PerformClick)
         Settle(f)
         Finish(f)
     End Sub
