@@ -118,11 +118,8 @@ Public Class MenuTests
 
     <Fact>
     Sub About_ShowsTheUnitsChecksumAndFuse()
-        Dim log As String = IO.Path.GetTempFileName()
-        Environment.SetEnvironmentVariable("XJ1000FR_LOG", log)
-        Dim f As XJ1000FR.Form1 = Start()
-        Environment.SetEnvironmentVariable("XJ1000FR_LOG", Nothing)
-        Dim reports As List(Of Byte()) = Sent(log)
+        Dim reports As List(Of Byte()) = Nothing
+        Dim f As XJ1000FR.Form1 = StartLogged(reports)
         Dim cks As Byte() = reports.Find(Function(r) r(1) = &H24 AndAlso r(2) = &H15)
         Dim fuse As Byte() = reports.Find(Function(r) r(1) = &H24 AndAlso r(2) = &H16)
         Dim said As String = Answer(f, AddressOf MenuItemOf(f, "AboutToolStripMenuItem").PerformClick)

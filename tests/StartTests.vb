@@ -4,11 +4,8 @@ Imports Xunit
 Public Class StartTests
     <Fact>
     Sub Start_ShowsTheStateTheUnitSends()
-        Dim log As String = IO.Path.GetTempFileName()
-        Environment.SetEnvironmentVariable("XJ1000FR_LOG", log)
-        Dim f As XJ1000FR.Form1 = Start()
-        Environment.SetEnvironmentVariable("XJ1000FR_LOG", Nothing)
-        Dim reports As List(Of Byte()) = Sent(log)
+        Dim reports As List(Of Byte()) = Nothing
+        Dim f As XJ1000FR.Form1 = StartLogged(reports)
         Dim i As Integer = reports.FindIndex(Function(r) r(1) = &H24 AndAlso r(2) = &H12)
         Dim u As New List(Of Byte)(reports(i).Skip(4).Take(5))
         u.AddRange(reports(i + 1).Skip(1))

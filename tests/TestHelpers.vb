@@ -129,13 +129,17 @@ Module TestHelpers
         Settle(f)
     End Sub
 
-    ''' <summary>The reports the unit sent while the log named by XJ1000FR_LOG was being kept.</summary>
-    Function Sent(ByVal log As String) As List(Of Byte())
-        Dim reports As New List(Of Byte())
+    ''' <summary>Starts a window as Start does and gives the reports the unit sent meanwhile.</summary>
+    Function StartLogged(ByRef reports As List(Of Byte())) As XJ1000FR.Form1
+        Dim log As String = IO.Path.GetTempFileName()
+        Environment.SetEnvironmentVariable("XJ1000FR_LOG", log)
+        Dim f As XJ1000FR.Form1 = Start()
+        Environment.SetEnvironmentVariable("XJ1000FR_LOG", Nothing)
+        reports = New List(Of Byte())
         For Each line As String In IO.File.ReadAllLines(log)
             If line.StartsWith("send") Then reports.Add(Array.ConvertAll(line.Substring(5).Split(" "c), Function(h) Convert.ToByte(h, 16)))
         Next
-        Return reports
+        Return f
     End Function
 
     ''' <summary>
