@@ -23,6 +23,9 @@ static pthread_mutex_t mu = PTHREAD_MUTEX_INITIALIZER;
 static pthread_cond_t arrived = PTHREAD_COND_INITIALIZER;
 static unsigned char queue[QMAX][REPORT];
 static int qhead, qcount;
+/* What the unit pushes after a front-panel change waits here for the link polls. */
+static unsigned char outbox[QMAX][REPORT], lead = 0x24;
+static int ohead, ocount, pushing;
 static struct { unsigned char *buf; int len, got; intptr_t file; } reads[64];
 static intptr_t next_handle = 0x5A0000, next_event;
 
@@ -60,9 +63,10 @@ static void log_report(const char *what, const unsigned char *r)
 /* Queues one input report: report ID 0, then n bytes, zero-padded to 8. */
 static void put(const unsigned char *bytes, int n)
 {
-    unsigned char *r = queue[(qhead + qcount++) % QMAX];
+    unsigned char *r = pushing ? outbox[(ohead + ocount++) % QMAX] : queue[(qhead + qcount++) % QMAX];
     memset(r, 0, REPORT);
     memcpy(r + 1, bytes, n > 8 ? 8 : n);
+    if (pushing) return;
     log_report("send", r);
     pthread_cond_broadcast(&arrived);
 }
@@ -90,14 +94,14 @@ static void send_range(void)
 {
     int tail = live[4] == 1 ? freq_index(filter_freq(live[5])) - 2 : 29;
     int head = live[4] == 2 ? freq_index(filter_freq(live[5])) : freq_index(live[2] ? live[3] + 15 : 0);
-    PUT(0x24, 0x4A, head, tail);
+    PUT(lead, 0x4A, head, tail);
 }
 
 /* The gains of the EQ mode: the user's for mode 5, else the preset's. */
 static void send_gains(void)
 {
     const unsigned char *g = live[8] == 5 ? live + 14 : preset[live[8] % 5];
-    PUT(0x24, 0x13, live[8], 31, g[0], g[1], g[2], g[3]);
+    PUT(lead, 0x13, live[8], 31, g[0], g[1], g[2], g[3]);
     for (int i = 4; i < 31; i += 8) put(g + i, 31 - i < 8 ? 31 - i : 8);
 }
 
@@ -133,6 +137,19 @@ static void apply(const unsigned char *c, int n)
     }
 }
 
+/* A change made on the unit: the reports the same command gets, with lead 26, go to the outbox. */
+static void push(unsigned char *c, int n)
+{
+    apply(c + 1, n);
+    lead = c[0] = 0x26;
+    pushing = 1;
+    if (c[1] == 0x48) send_gains();
+    put(c, n + 1);
+    if (c[1] == 0x48 || (c[1] >= 0x40 && c[1] <= 0x42)) send_range();
+    lead = 0x24;
+    pushing = 0;
+}
+
 /* Takes the first line of the front-panel file, if any, and leaves the rest. */
 static int panel_change(unsigned char *c)
 {
@@ -160,7 +177,8 @@ static void command(const unsigned char *r)
     switch (cmd) {
     case 0x12: send_state(1); break;
     case 0x1C:
-        if ((n = panel_change(c + 1)) > 0) { apply(c + 1, n); c[0] = 0x26; put(c, n + 1); }
+        if ((n = panel_change(c + 1)) > 0) push(c, n);
+        if (ocount > 0) { put(outbox[ohead] + 1, 8); ohead = (ohead + 1) % QMAX; ocount--; }
         else PUT(0x24, 0x1C);
         break;
     case 0x30: case 0x34: case 0x43: case 0x49:

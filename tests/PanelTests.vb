@@ -177,7 +177,7 @@ Public Class PanelTests
         Dim f As XJ1000FR.Form1 = Start()
         Baseline(f)
         Dim panel As String = IO.Path.GetTempFileName()
-        IO.File.WriteAllText(panel, "30 28 28" & vbLf & "43 02" & vbLf & "45 01 01" & vbLf & "48 01" & vbLf & "49 03 0D" & vbLf & "34 01" & vbLf)
+        IO.File.WriteAllText(panel, "30 28 28" & vbLf & "43 02" & vbLf & "45 01 01" & vbLf & "41 02 20 02" & vbLf & "48 02" & vbLf & "49 0A 0D" & vbLf & "34 01" & vbLf)
         Environment.SetEnvironmentVariable("XJ1000FR_PANEL", panel)
         Assert.True(Pump(Function() IO.File.ReadAllText(panel) = ""))
         Settle(f)
@@ -186,8 +186,9 @@ Public Class PanelTests
         Assert.Equal(CByte(1), GetField(f, "mute_status"))
         Assert.Equal("90", TextOf(f, "LAB_Phase_Value"))
         Assert.True(Ctl(Of CheckBox)(f, "CheckBox_Trigger").Checked)
-        Assert.True(Ctl(Of RadioButton)(f, "RadioButton_EQ_Music").Checked)
-        Assert.Equal("+3", TextOf(f, "Label_g4"))
+        Assert.True(Ctl(Of RadioButton)(f, "RadioButton_EQ_Movie").Checked)
+        ' Band 6 (Movie's +4) lies below the high-pass and is parked; bands 7-9 show Movie's gains.
+        Assert.Equal({" 0", "+3", "+2", "+1", "+3"}, {TextOf(f, "Label_g7"), TextOf(f, "Label_g8"), TextOf(f, "Label_g9"), TextOf(f, "Label_g10"), TextOf(f, "Label_g11")})
         Finish(f)
     End Sub
 End Class
