@@ -137,17 +137,16 @@ static void apply(const unsigned char *c, int n)
     }
 }
 
-/* A change made on the unit: the reports the same command gets, with lead 26, go to the outbox. */
-static void push(unsigned char *c, int n)
+/* Applies a change (c[0] the lead, then the command and its data) and sends what it gets: an EQ
+   mode's gains first, then the change itself, then after a filter or an EQ mode the band range. */
+static void answer(unsigned char *c, int n)
 {
     apply(c + 1, n);
-    lead = c[0] = 0x26;
-    pushing = 1;
+    lead = c[0];
     if (c[1] == 0x48) send_gains();
     put(c, n + 1);
     if (c[1] == 0x48 || (c[1] >= 0x40 && c[1] <= 0x42)) send_range();
     lead = 0x24;
-    pushing = 0;
 }
 
 /* Takes the first line of the front-panel file, if any, and leaves the rest. */
@@ -172,20 +171,18 @@ static int panel_change(unsigned char *c)
 
 static void command(const unsigned char *r)
 {
-    unsigned char cmd = r[3], d1 = r[4], d2 = r[5], c[8] = {cmd, d1, d2};
+    unsigned char cmd = r[3], d1 = r[4], d2 = r[5], c[9] = {0x24, cmd, d1, d2};
     int n;
     switch (cmd) {
     case 0x12: send_state(1); break;
     case 0x1C:
-        if ((n = panel_change(c + 1)) > 0) push(c, n);
+        /* A change made on the unit: what the same command gets, with lead 26, goes to the outbox. */
+        if ((n = panel_change(c + 1)) > 0) { c[0] = 0x26; pushing = 1; answer(c, n); pushing = 0; }
         if (ocount > 0) { put(outbox[ohead] + 1, 8); ohead = (ohead + 1) % QMAX; ocount--; }
         else PUT(0x24, 0x1C);
         break;
-    case 0x30: case 0x34: case 0x43: case 0x49:
-        apply(c, 3); PUT(0x24, cmd, d1, d2); break;
-    case 0x40: case 0x41: case 0x42:
-        apply(c, 3); PUT(0x24, cmd, d1, d2); send_range(); break;
-    case 0x45: apply(c, 2); PUT(0x24, 0x45, d1, d1); break;
+    case 0x30: case 0x34: case 0x40: case 0x41: case 0x42: case 0x43: case 0x49: answer(c, 3); break;
+    case 0x45: apply(c + 1, 2); PUT(0x24, 0x45, d1, d1); break;
     case 0x47:
         if (d1 == 0 && d2 < 4) { memcpy(bank[d2], live, 45); PUT(0x24, 0x47, 0, d2); }
         else if (d1 == 1 && d2 < 4) { memcpy(live, bank[d2], 45); send_state(1); }
@@ -200,7 +197,7 @@ static void command(const unsigned char *r)
         else if (d1 == 7) for (int i = 0; i < 4 && r[2] + i < 45; i++) bank[write_bank][r[2] + i] = r[5 + i];
         else if (d1 == 8) send_state(0);
         break;
-    case 0x48: apply(c, 2); send_gains(); PUT(0x24, 0x48, d1); send_range(); break;
+    case 0x48: answer(c, 2); break;
     }
 }
 
