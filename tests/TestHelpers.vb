@@ -13,6 +13,11 @@ Imports Xunit
 Module TestHelpers
     Private Const Hidden As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
 
+    ''' <summary>Mono's file dialog falls back to the desktop when its remembered folder is gone.</summary>
+    Sub New()
+        IO.Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.Desktop))
+    End Sub
+
     ''' <summary>Opens a window and waits until it has downloaded the unit's state.</summary>
     Function Start() As XJ1000FR.Form1
         Dim f As XJ1000FR.Form1 = Open(Nothing)
