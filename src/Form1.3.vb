@@ -523,7 +523,7 @@ Partial Public Class Form1
         Else
             Button_Subsonic.BackgroundImage = My.Resources.Apass
             TrackBar_Subsonic.Enabled = False
-            LAB_Subsonic_Freq.Enabled = True
+            LAB_Subsonic_Freq.Enabled = False
         End If
 
 

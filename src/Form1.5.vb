@@ -217,9 +217,9 @@ Partial Public Class Form1
             If Result <> 0 Then
                 ' Success
                 Dim v As Integer = Capabilities.NumberInputValueCaps
-                ' Dim X(v - 1) sets an upper bound of v - 1, so v = 3 gives three elements,
-                ' indexes 0 to 2. With v = 0 the bound is -1 and the array is empty.
-                Dim HidValueC(v - 1) As Byte
+                ' HidP_GetValueCaps writes v HIDP_VALUE_CAPS structures of 72 bytes each, so the
+                ' buffer holds v * 72 bytes. With v = 0 the bound is -1 and the array is empty.
+                Dim HidValueC(v * 72 - 1) As Byte
                 ' Call for get Valide caps
                 Result = HidP_GetValueCaps(0, HidValueC, v, PreparsedData)
                 Result = HidP_GetValueCaps(0, HidValueC, v, PreparsedData)
@@ -306,7 +306,7 @@ Partial Public Class Form1
 
             ' Failure is reported as False rather than as an exception. Only errors thrown by the
             ' marshalling calls reach the Catch.
-            If deviceNotificationHandle.ToInt32 = IntPtr.Zero.ToInt32 Then
+            If deviceNotificationHandle.ToInt64 = IntPtr.Zero.ToInt64 Then
                 ' Notification registration failed
                 Return False
             Else
@@ -488,6 +488,8 @@ Partial Public Class Form1
                     ' Get the String containing the devicePathName.
 
                     devicePathName(MemberIndex) = Marshal.PtrToStringAuto(pdevicePathName)
+                    Marshal.FreeHGlobal(DetailDataBuffer)
+                    DetailDataBuffer = IntPtr.Zero
 
                     ' The function name doubles as the result variable. It becomes True once a
                     ' path is stored and stays True for the rest of the loop.
@@ -506,8 +508,8 @@ Partial Public Class Form1
         Finally
             ' Free the memory allocated previously by AllocHGlobal.
             If Not (DetailDataBuffer = IntPtr.Zero) Then
-                ' The Zero check covers the case where no interface was found and no detail buffer
-                ' was ever allocated.
+                ' The Zero check covers the case where no detail buffer is still held: none was
+                ' allocated, or the loop freed each one once its path was read.
                 Marshal.FreeHGlobal(DetailDataBuffer)
             End If
 
@@ -802,7 +804,7 @@ Partial Public Class Form1
 
 
         ' A new event is created on each call and handed to the OVERLAPPED, so the pending read
-        ' signals it when it completes.
+        ' signals it when it completes. It is closed when the call ends.
         Dim eventObject As IntPtr
         Dim noBytesRead As Integer
         Dim ovlapStruct As System.Threading.NativeOverlapped
@@ -920,16 +922,6 @@ Partial Public Class Form1
                 Marshal.Copy(pinBuffer, inputReportBuffer, 0, noBytesRead)
             End If
 
-            ' Both blocks are freed only after the read has completed, timed out or been
-            ' cancelled, because the driver writes to them while the read is pending.
-            If Not overlapped = IntPtr.Zero Then
-                Marshal.FreeHGlobal(overlapped)
-            End If
-
-            If Not pinBuffer = IntPtr.Zero Then
-                Marshal.FreeHGlobal(pinBuffer)
-            End If
-
         Catch ex As Exception
             If DEBUG_EN Then
                 DisplayException("Hid", ex)
@@ -938,6 +930,18 @@ Partial Public Class Form1
             ' only when the caller collects the results with EndInvoke.
             hidHandle.Close()
             myDeviceDetected = False
+        Finally
+            ' Both blocks are freed only after the read has completed, timed out, been
+            ' cancelled or failed, because the driver writes to them while the read is pending.
+            ' The event is closed with them.
+            If Not overlapped = IntPtr.Zero Then
+                Marshal.FreeHGlobal(overlapped)
+            End If
+
+            If Not pinBuffer = IntPtr.Zero Then
+                Marshal.FreeHGlobal(pinBuffer)
+            End If
+            ImportDllFile.CloseHandle(eventObject)
         End Try
     End Sub
 
@@ -1033,16 +1037,15 @@ Partial Public Class Form1
                 Frame_EqMode_Display()
 
             Case "Set_User_Gain"
-                ' formText is the band index 0 to 29, with bands below 15 on page 0 and above 15
+                ' formText is the band index 0 to 29, with bands below 15 on page 0 and from 15
                 ' on page 1. When the band lies on the page not shown, the page is switched and
-                ' the whole page is redrawn instead of one slider. Band 15 matches neither test
-                ' and falls into the Select.
+                ' the whole page is redrawn instead of one slider.
                 If Val(formText) < 15 And eq_page = 1 Then
                     eq_page = 0
                     Button_EQ_Page.BackgroundImage = My.Resources.sig_right
                     Show_Eq_Page_Freq()
                     Show_Eq_Page_TrackBar()
-                ElseIf Val(formText) > 15 And eq_page = 0 Then
+                ElseIf Val(formText) >= 15 And eq_page = 0 Then
 
                     eq_page = 1
                     Button_EQ_Page.BackgroundImage = My.Resources.sig_left
@@ -1105,8 +1108,7 @@ Partial Public Class Form1
 
 
                         Case 15
-                            ' Band 15 updates TrackBar_g1 only when page 1 is already showing. On
-                            ' page 0 this action changes nothing.
+                            ' Band 15 reaches here only when page 1 is already showing.
                             If eq_page = 1 Then
                                 TrackBar_g1.Value = Eq_Gain(15)
                                 Label_g1.Text = Eq_Text(TrackBar_g1.Value)

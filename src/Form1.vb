@@ -127,7 +127,7 @@ Partial Public Class Form1
     ''' This blocks the calling thread for the whole wait. Called from a UI event or Timer1's Tick
     ''' handler, it also stops the form from repainting and handling input until it returns.
     ''' </summary>
-    Public Declare Ansi Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Long)
+    Public Declare Ansi Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Integer)
 
     ''' <summary>
     ''' Any further setup belongs after this call, so that it runs only once InitializeComponent has

@@ -345,7 +345,7 @@ Partial Public Class Form1
 
                 ' Paging state is left unchanged here, so a transfer in progress still expects its
                 ' next page from the following report.
-                TextBox_Debug.Text = "The attempt to read an Input report has failed."
+                Invoke(New Action(Sub() TextBox_Debug.Text = "The attempt to read an Input report has failed."))
 
             End If 'end the IsCompleted, IsSuccess block
 
@@ -504,6 +504,10 @@ Friend Class ImportDllFile
     ''' </summary>
     <DllImport("kernel32.dll", SetLastError:=True)> _
     Public Shared Function ReadFile(ByVal hFile As SafeFileHandle, ByVal lpBuffer As IntPtr, ByVal nNumberOfBytesToRead As Integer, ByRef lpNumberOfBytesRead As Integer, ByVal lpOverlapped As IntPtr) As Boolean
+    End Function
+
+    <DllImport("kernel32.dll", SetLastError:=True)> _
+    Public Shared Function CloseHandle(ByVal hObject As IntPtr) As Boolean
     End Function
 
     <DllImport("kernel32.dll", SetLastError:=True)> _

@@ -202,7 +202,7 @@ static void command(const unsigned char *r)
 }
 
 /* ---- kernel32 ---- */
-void Sleep(int64_t ms) { usleep((useconds_t)ms * 1000); }
+void Sleep(uint32_t ms) { usleep((useconds_t)ms * 1000); }
 
 intptr_t CreateFile(const char *name, uint32_t access, int share, void *security, int disposition, int flags, int template_file)
 {
@@ -257,6 +257,9 @@ void *CreateEvent(void *security, int manual_reset, int initial_state, const cha
     pthread_mutex_unlock(&mu);
     return (void *)e;
 }
+
+/* An event here is only a number naming a read's slot: closing it has nothing to release. */
+int CloseHandle(void *handle) { return 1; }
 
 int WaitForSingleObject(void *event, int ms)
 {
