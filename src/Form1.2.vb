@@ -9,7 +9,7 @@ Partial Public Class Form1
     Public Sub Send_Oder_Command(ByVal device As Byte, ByVal command As Byte)
         Dim OutPutReport(3) As Byte
 
-        OutPutReport(0) = &H23
+        OutPutReport(0) = M_Command.COM_LEAD_CHAR
         OutPutReport(1) = device
         OutPutReport(2) = command
 
@@ -20,7 +20,7 @@ Partial Public Class Form1
         Sleep(150)
         If DEBUG_EN = True Then
             ' Command &H1C is sent but not written to the debug log; every other command is.
-            If OutPutReport(2) = &H1C Then
+            If OutPutReport(2) = M_Command.COM_CONNECT_CHECK Then
 
             Else
                 ' New entries are prepended, so the newest line is always at the top of the log.
@@ -36,7 +36,7 @@ Partial Public Class Form1
     Public Sub Send_Data_Command(ByVal device As Byte, ByVal command As Byte, ByVal data1 As Byte, ByVal data2 As Byte)
         Dim OutPutReport(4) As Byte
 
-        OutPutReport(0) = &H23
+        OutPutReport(0) = M_Command.COM_LEAD_CHAR
         OutPutReport(1) = device
         OutPutReport(2) = command
         OutPutReport(3) = data1
@@ -86,7 +86,7 @@ Partial Public Class Form1
         End If
 
         If Port_Ready = True Then
-            Call Send_Oder_Command(&HFF, &H12)
+            Call Send_Oder_Command(M_Command.DEFUALT_DEVICE, M_Command.COM_LOAD_DATAS)
             ReportInCounter = 16
             ' Factory_Test was set to False above, so cks_link is not set on this path.
             If Factory_Test = True Then

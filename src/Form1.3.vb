@@ -391,7 +391,7 @@ Partial Public Class Form1
         Chang_Mute_Icon(mute_status)
 
         ReportInCounter = ReportInCounter + 1
-        Send_Data_Command(&HFF, &H34, mute_status, &HFF)
+        Send_Data_Command(M_Command.DEFUALT_DEVICE, M_Command.COM_VOLUME_DSP_MUTE, mute_status, &HFF)
 
     End Sub
 
@@ -439,7 +439,7 @@ Partial Public Class Form1
         ' the pair together whichever slider moved.
         If Function_Key = True Then
             ReportInCounter = ReportInCounter + 1
-            Send_Data_Command(&HFF, &H30, Udata(0), Udata(1))
+            Send_Data_Command(M_Command.DEFUALT_DEVICE, M_Command.COM_VOLUME_IC_CH, Udata(0), Udata(1))
         End If
     End Sub
 
@@ -476,7 +476,7 @@ Partial Public Class Form1
 
         If Function_Key = True Then
             ReportInCounter = ReportInCounter + 1
-            Send_Data_Command(&HFF, &H30, Udata(0), Udata(1))
+            Send_Data_Command(M_Command.DEFUALT_DEVICE, M_Command.COM_VOLUME_IC_CH, Udata(0), Udata(1))
         End If
     End Sub
 
@@ -544,7 +544,7 @@ Partial Public Class Form1
 
         ' Filter commands raise ReportInCounter by 2 rather than the 1 used by volume and mute.
         ReportInCounter = ReportInCounter + 2
-        Send_Data_Command(0, &H40, Udata(2), Udata(3))
+        Send_Data_Command(0, M_Command.COM_SUNSONIC_FILTER, Udata(2), Udata(3))
 
     End Sub
 
@@ -560,7 +560,7 @@ Partial Public Class Form1
 
         If Function_Key = True Then
             ReportInCounter = ReportInCounter + 2
-            Send_Data_Command(0, &H40, Udata(2), Udata(3))
+            Send_Data_Command(0, M_Command.COM_SUNSONIC_FILTER, Udata(2), Udata(3))
         End If
     End Sub
 
@@ -612,7 +612,7 @@ Partial Public Class Form1
         Chang_Filter_Icon(Udata(4))
 
         ReportInCounter = ReportInCounter + 2
-        Send_Data_Command(0, &H41, Udata(4), Udata(5))
+        Send_Data_Command(0, M_Command.COM_CROSSOVER_FILTER, Udata(4), Udata(5))
 
     End Sub
 
@@ -626,7 +626,7 @@ Partial Public Class Form1
 
         If Function_Key = True Then
             ReportInCounter = ReportInCounter + 2
-            Send_Data_Command(0, &H41, Udata(4), Udata(5))
+            Send_Data_Command(0, M_Command.COM_CROSSOVER_FILTER, Udata(4), Udata(5))
         End If
     End Sub
 
@@ -643,7 +643,7 @@ Partial Public Class Form1
         If Function_Key = True Then
 
             ReportInCounter = ReportInCounter + 2
-            Send_Data_Command(0, &H42, Udata(6), &HFF)
+            Send_Data_Command(0, M_Command.COM_CROSSOVER_SLOPE, Udata(6), &HFF)
         End If
 
     End Sub
@@ -659,7 +659,7 @@ Partial Public Class Form1
 
         If Function_Key = True Then
             ReportInCounter = ReportInCounter + 1
-            Send_Data_Command(0, &H43, Udata(7), &HFF)
+            Send_Data_Command(0, M_Command.COM_PHASE_EDGE, Udata(7), &HFF)
 
         End If
 
@@ -671,7 +671,7 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub CheckBox_Trigger_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox_Trigger.Click
         ReportInCounter = ReportInCounter + 1
-        Send_Data_Command(0, &H45, Udata(9), &HFF)
+        Send_Data_Command(0, M_Command.COM_TRIGGER, Udata(9), &HFF)
 
     End Sub
 
@@ -704,7 +704,7 @@ Partial Public Class Form1
     Private Sub Button_Store_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button_Store.Click
 
         ReportInCounter = ReportInCounter + 1
-        Send_Data_Command(&HFF, &H47, 0, memory_index)
+        Send_Data_Command(M_Command.DEFUALT_DEVICE, M_Command.COM_MEMORY, M_Command.MEM_STORE, memory_index)
 
     End Sub
 
@@ -715,7 +715,7 @@ Partial Public Class Form1
     Private Sub Button_Recall_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button_Recall.Click
 
         ReportInCounter = ReportInCounter + 16
-        Send_Data_Command(&HFF, &H47, 1, memory_index)
+        Send_Data_Command(M_Command.DEFUALT_DEVICE, M_Command.COM_MEMORY, M_Command.MEM_RECALL, memory_index)
         Button_Recall.Enabled = False
         Sleep(1000)
     End Sub
@@ -729,7 +729,7 @@ Partial Public Class Form1
 
         If Function_Key = True Then
             ReportInCounter = ReportInCounter + 7
-            Send_Data_Command(&HFF, &H48, Udata(8), &HFF)
+            Send_Data_Command(M_Command.DEFUALT_DEVICE, M_Command.COM_EQ_MODE, Udata(8), &HFF)
             Sleep(100)
         End If
     End Sub
@@ -823,9 +823,9 @@ Partial Public Class Form1
             ' Command &H49 carries the absolute band index and its gain: band 0 on page 0, band 15
             ' otherwise.
             If eq_page = 0 Then
-                Send_Data_Command(&HFF, &H49, 0, Eq_Gain(0))
+                Send_Data_Command(M_Command.DEFUALT_DEVICE, M_Command.COM_EQ_GAIN, 0, Eq_Gain(0))
             Else
-                Send_Data_Command(&HFF, &H49, 15, Eq_Gain(15))
+                Send_Data_Command(M_Command.DEFUALT_DEVICE, M_Command.COM_EQ_GAIN, 15, Eq_Gain(15))
             End If
         End If
 
@@ -842,9 +842,9 @@ Partial Public Class Form1
 
             ReportInCounter = ReportInCounter + 1
             If eq_page = 0 Then
-                Send_Data_Command(&HFF, &H49, 1, Eq_Gain(1))
+                Send_Data_Command(M_Command.DEFUALT_DEVICE, M_Command.COM_EQ_GAIN, 1, Eq_Gain(1))
             Else
-                Send_Data_Command(&HFF, &H49, 16, Eq_Gain(16))
+                Send_Data_Command(M_Command.DEFUALT_DEVICE, M_Command.COM_EQ_GAIN, 16, Eq_Gain(16))
             End If
         End If
     End Sub
@@ -860,9 +860,9 @@ Partial Public Class Form1
 
             ReportInCounter = ReportInCounter + 1
             If eq_page = 0 Then
-                Send_Data_Command(&HFF, &H49, 2, Eq_Gain(2))
+                Send_Data_Command(M_Command.DEFUALT_DEVICE, M_Command.COM_EQ_GAIN, 2, Eq_Gain(2))
             Else
-                Send_Data_Command(&HFF, &H49, 17, Eq_Gain(17))
+                Send_Data_Command(M_Command.DEFUALT_DEVICE, M_Command.COM_EQ_GAIN, 17, Eq_Gain(17))
             End If
         End If
     End Sub
@@ -878,9 +878,9 @@ Partial Public Class Form1
 
             ReportInCounter = ReportInCounter + 1
             If eq_page = 0 Then
-                Send_Data_Command(&HFF, &H49, 3, Eq_Gain(3))
+                Send_Data_Command(M_Command.DEFUALT_DEVICE, M_Command.COM_EQ_GAIN, 3, Eq_Gain(3))
             Else
-                Send_Data_Command(&HFF, &H49, 18, Eq_Gain(18))
+                Send_Data_Command(M_Command.DEFUALT_DEVICE, M_Command.COM_EQ_GAIN, 18, Eq_Gain(18))
             End If
         End If
     End Sub
@@ -897,9 +897,9 @@ Partial Public Class Form1
 
             ReportInCounter = ReportInCounter + 1
             If eq_page = 0 Then
-                Send_Data_Command(&HFF, &H49, 4, Eq_Gain(4))
+                Send_Data_Command(M_Command.DEFUALT_DEVICE, M_Command.COM_EQ_GAIN, 4, Eq_Gain(4))
             Else
-                Send_Data_Command(&HFF, &H49, 19, Eq_Gain(19))
+                Send_Data_Command(M_Command.DEFUALT_DEVICE, M_Command.COM_EQ_GAIN, 19, Eq_Gain(19))
             End If
         End If
     End Sub
@@ -915,9 +915,9 @@ Partial Public Class Form1
 
             ReportInCounter = ReportInCounter + 1
             If eq_page = 0 Then
-                Send_Data_Command(&HFF, &H49, 5, Eq_Gain(5))
+                Send_Data_Command(M_Command.DEFUALT_DEVICE, M_Command.COM_EQ_GAIN, 5, Eq_Gain(5))
             Else
-                Send_Data_Command(&HFF, &H49, 20, Eq_Gain(20))
+                Send_Data_Command(M_Command.DEFUALT_DEVICE, M_Command.COM_EQ_GAIN, 20, Eq_Gain(20))
             End If
         End If
     End Sub
@@ -933,9 +933,9 @@ Partial Public Class Form1
 
             ReportInCounter = ReportInCounter + 1
             If eq_page = 0 Then
-                Send_Data_Command(&HFF, &H49, 6, Eq_Gain(6))
+                Send_Data_Command(M_Command.DEFUALT_DEVICE, M_Command.COM_EQ_GAIN, 6, Eq_Gain(6))
             Else
-                Send_Data_Command(&HFF, &H49, 21, Eq_Gain(21))
+                Send_Data_Command(M_Command.DEFUALT_DEVICE, M_Command.COM_EQ_GAIN, 21, Eq_Gain(21))
             End If
         End If
     End Sub
@@ -952,9 +952,9 @@ Partial Public Class Form1
 
             ReportInCounter = ReportInCounter + 1
             If eq_page = 0 Then
-                Send_Data_Command(&HFF, &H49, 7, Eq_Gain(7))
+                Send_Data_Command(M_Command.DEFUALT_DEVICE, M_Command.COM_EQ_GAIN, 7, Eq_Gain(7))
             Else
-                Send_Data_Command(&HFF, &H49, 22, Eq_Gain(22))
+                Send_Data_Command(M_Command.DEFUALT_DEVICE, M_Command.COM_EQ_GAIN, 22, Eq_Gain(22))
             End If
         End If
     End Sub

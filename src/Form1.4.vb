@@ -27,9 +27,9 @@ Partial Public Class Form1
             If eq_page = 0 Then
                 ' The third argument is the band index and the fourth its gain; each branch sends
                 ' the same index that was just written, 8 on page 0 and 23 otherwise.
-                Send_Data_Command(255, 73, 8, Eq_Gain(8))
+                Send_Data_Command(M_Command.DEFUALT_DEVICE, M_Command.COM_EQ_GAIN, 8, Eq_Gain(8))
             Else
-                Send_Data_Command(255, 73, 23, Eq_Gain(23))
+                Send_Data_Command(M_Command.DEFUALT_DEVICE, M_Command.COM_EQ_GAIN, 23, Eq_Gain(23))
             End If
         End If
     End Sub
@@ -45,9 +45,9 @@ Partial Public Class Form1
             Eq_Gain_Backup(9 + 15 * eq_page) = Eq_Gain(9 + 15 * eq_page)
             ReportInCounter = ReportInCounter + 1
             If eq_page = 0 Then
-                Send_Data_Command(255, 73, 9, Eq_Gain(9))
+                Send_Data_Command(M_Command.DEFUALT_DEVICE, M_Command.COM_EQ_GAIN, 9, Eq_Gain(9))
             Else
-                Send_Data_Command(255, 73, 24, Eq_Gain(24))
+                Send_Data_Command(M_Command.DEFUALT_DEVICE, M_Command.COM_EQ_GAIN, 24, Eq_Gain(24))
             End If
         End If
     End Sub
@@ -63,9 +63,9 @@ Partial Public Class Form1
             Eq_Gain_Backup(10 + 15 * eq_page) = Eq_Gain(10 + 15 * eq_page)
             ReportInCounter = ReportInCounter + 1
             If eq_page = 0 Then
-                Send_Data_Command(255, 73, 10, Eq_Gain(10))
+                Send_Data_Command(M_Command.DEFUALT_DEVICE, M_Command.COM_EQ_GAIN, 10, Eq_Gain(10))
             Else
-                Send_Data_Command(255, 73, 25, Eq_Gain(25))
+                Send_Data_Command(M_Command.DEFUALT_DEVICE, M_Command.COM_EQ_GAIN, 25, Eq_Gain(25))
             End If
         End If
     End Sub
@@ -80,9 +80,9 @@ Partial Public Class Form1
             Eq_Gain_Backup(11 + 15 * eq_page) = Eq_Gain(11 + 15 * eq_page)
             ReportInCounter = ReportInCounter + 1
             If eq_page = 0 Then
-                Send_Data_Command(255, 73, 11, Eq_Gain(11))
+                Send_Data_Command(M_Command.DEFUALT_DEVICE, M_Command.COM_EQ_GAIN, 11, Eq_Gain(11))
             Else
-                Send_Data_Command(255, 73, 26, Eq_Gain(26))
+                Send_Data_Command(M_Command.DEFUALT_DEVICE, M_Command.COM_EQ_GAIN, 26, Eq_Gain(26))
             End If
         End If
     End Sub
@@ -97,9 +97,9 @@ Partial Public Class Form1
             Eq_Gain_Backup(12 + 15 * eq_page) = Eq_Gain(12 + 15 * eq_page)
             ReportInCounter = ReportInCounter + 1
             If eq_page = 0 Then
-                Send_Data_Command(255, 73, 12, Eq_Gain(12))
+                Send_Data_Command(M_Command.DEFUALT_DEVICE, M_Command.COM_EQ_GAIN, 12, Eq_Gain(12))
             Else
-                Send_Data_Command(255, 73, 27, Eq_Gain(27))
+                Send_Data_Command(M_Command.DEFUALT_DEVICE, M_Command.COM_EQ_GAIN, 27, Eq_Gain(27))
             End If
         End If
     End Sub
@@ -114,9 +114,9 @@ Partial Public Class Form1
             Eq_Gain_Backup(13 + 15 * eq_page) = Eq_Gain(13 + 15 * eq_page)
             ReportInCounter = ReportInCounter + 1
             If eq_page = 0 Then
-                Send_Data_Command(255, 73, 13, Eq_Gain(13))
+                Send_Data_Command(M_Command.DEFUALT_DEVICE, M_Command.COM_EQ_GAIN, 13, Eq_Gain(13))
             Else
-                Send_Data_Command(255, 73, 28, Eq_Gain(28))
+                Send_Data_Command(M_Command.DEFUALT_DEVICE, M_Command.COM_EQ_GAIN, 28, Eq_Gain(28))
             End If
         End If
     End Sub
@@ -132,9 +132,9 @@ Partial Public Class Form1
             Eq_Gain_Backup(14 + 15 * eq_page) = Eq_Gain(14 + 15 * eq_page)
             ReportInCounter = ReportInCounter + 1
             If eq_page = 0 Then
-                Send_Data_Command(255, 73, 14, Eq_Gain(14))
+                Send_Data_Command(M_Command.DEFUALT_DEVICE, M_Command.COM_EQ_GAIN, 14, Eq_Gain(14))
             Else
-                Send_Data_Command(255, 73, 29, Eq_Gain(29))
+                Send_Data_Command(M_Command.DEFUALT_DEVICE, M_Command.COM_EQ_GAIN, 29, Eq_Gain(29))
             End If
         End If
     End Sub
@@ -606,7 +606,7 @@ Partial Public Class Form1
             ' Setting 36 holds back Timer1_Tick's poll, which is sent only when the counter is
             ' zero. FindTheHid has flushed any reply still counted, so the count starts afresh.
             ReportInCounter = 36
-            Send_Data_Command(&HFF, &H47, 4, &HFF) 'Download All 
+            Send_Data_Command(M_Command.DEFUALT_DEVICE, M_Command.COM_MEMORY, M_Command.READ_MEM_BANK, &HFF) 'Download All 
             Sleep(50)
         End If
     End Sub
@@ -665,13 +665,13 @@ Partial Public Class Form1
                 ToolStripProgressBar.Visible = True
                 ' Bytes 0, 2 and 3 are the same in every data report; byte 1 carries the starting
                 ' column and bytes 4 to 7 carry the data.
-                output_report(0) = &H23 '#
-                output_report(2) = &H47 'G
-                output_report(3) = 7
+                output_report(0) = M_Command.COM_LEAD_CHAR '#
+                output_report(2) = M_Command.COM_MEMORY 'G
+                output_report(3) = M_Command.WRITE_BANK_DATA
                 For i = 0 To 4
                     ' Announces which row the following reports belong to; the row number is the
                     ' last argument.
-                    Send_Data_Command(&HFF, &H47, 6, i)
+                    Send_Data_Command(M_Command.DEFUALT_DEVICE, M_Command.COM_MEMORY, M_Command.WRITE_BANK_SET, i)
                     Sleep(3)
                     ' m counts the bytes placed in the current report, 0 to 3. It is reset for
                     ' each row so every row's first report starts at column 0.
@@ -749,7 +749,7 @@ Partial Public Class Form1
                 Next
                 ToolStripProgressBar.Value = ToolStripProgressBar.Maximum
                 ' Sent even if some exchanges failed, because failures only set Port_Err.
-                Send_Data_Command(&HFF, &H47, 8, 0) 'Active rewrite Eq Filter and generator
+                Send_Data_Command(M_Command.DEFUALT_DEVICE, M_Command.COM_MEMORY, M_Command.WRITE_FINISH, 0) 'Active rewrite Eq Filter and generator
                 ' Assigned rather than incremented, so it replaces whatever count the earlier
                 ' commands left.
                 ReportInCounter = 15
@@ -804,7 +804,7 @@ Partial Public Class Form1
 
         If Port_Ready Then
 
-            Send_Oder_Command(&HFF, &H12) 'Download All 
+            Send_Oder_Command(M_Command.DEFUALT_DEVICE, M_Command.COM_LOAD_DATAS) 'Download All 
             ReportInCounter = 16
             Sleep(50)
         Else
@@ -849,7 +849,7 @@ Partial Public Class Form1
             ReportInCounter = 0
         End If
         If ((ReportInCounter = 0) And (myDeviceDetected = True) And (Factory_Test = False)) Then
-            Send_Oder_Command(&HFF, &H1C)
+            Send_Oder_Command(M_Command.DEFUALT_DEVICE, M_Command.COM_CONNECT_CHECK)
             ReportInCounter = 1
             Sleep(10)
         End If

@@ -203,14 +203,14 @@ Partial Public Class Form1
                         ' Sub-code 4 announces 45 bank bytes in the following reports, and the
                         ' progress bar is opened only for bank 0, so a multi-bank read opens it
                         ' once. Sub-code 5 ends the sequence by saving and closing the bar.
-                        If readBuffer(3) = 4 Then
+                        If readBuffer(3) = M_Command.READ_MEM_BANK Then
                             Save_Data_Bank_N = True
                             SaveBank = readBuffer(4)
                             ReportIndex = 46 - 1
                             If SaveBank = 0 Then
                                 MyMarshalToForm("Display_ProgressBar", "")
                             End If
-                        ElseIf readBuffer(3) = 5 Then
+                        ElseIf readBuffer(3) = M_Command.SAVE_READY Then
                             MyMarshalToForm("Save_All_Data", "")
                             MyMarshalToForm("Close_ProgressBar", "")
                         End If
@@ -570,8 +570,8 @@ Module M_Command
     Public Const OFFSET_DATA3 As Integer = 4
 
     ''' <summary>
-    ''' Sub-codes sent after COM_MEMORY. The parser compares byte 3 of replies with the literal
-    ''' values of READ_MEM_BANK and SAVE_READY.
+    ''' Sub-codes sent after COM_MEMORY. The parser compares byte 3 of replies with READ_MEM_BANK
+    ''' and SAVE_READY.
     ''' </summary>
     Public Const MEM_STORE As Integer = 0
     Public Const MEM_RECALL As Integer = 1
