@@ -302,11 +302,11 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub Set_EQ_Freq_Index()
 
-        ' The defaults 0 and 29 (&H1D) remain for any end that neither branch below replaces.
+        ' The defaults 0 and 29 remain for any end that neither branch below replaces.
         freq_head = 0
-        freq_tail = &H1D
+        freq_tail = 29
 
-        If Udata(4) = &H1 Then
+        If Udata(4) = 1 Then
             ' Selector 1 moves the upper end. For example, Udata(5) = 100 converts to 530, which
             ' is index 15, so freq_tail becomes 13. Since Udata(4) is 1 here, the conversion never
             ' sees a zero switch.
@@ -315,7 +315,7 @@ Partial Public Class Form1
 
         ' Selector 2 takes the lower end from the filter setting. Any other selector, including 1,
         ' takes freq_head from the subsonic pair, so selector 1 ends up setting both ends.
-        If Udata(4) = &H2 Then
+        If Udata(4) = 2 Then
             freq_head = Set_Freq_Index(Tranfer_filter_Frequency(Udata(4), Udata(5)))
         Else
             freq_head = Set_Freq_Index(Tranfer_Subsonic_Frequency(Udata(2), Udata(3)))
@@ -520,8 +520,8 @@ Partial Public Class Form1
             data_col = Split(data_line(0), " ")
 
             ' The file needs five lines (upper bound 4) and 46 tokens on the first line (upper
-            ' bound &H2D = 45): 45 data bytes in columns 0 to 44 plus one checksum token.
-            If (UBound(data_line) <> &H4) Or (UBound(data_col) <> &H2D) Then
+            ' bound 45): 45 data bytes in columns 0 to 44 plus one checksum token.
+            If (UBound(data_line) <> 4) Or (UBound(data_col) <> 45) Then
                 parser_err = True
             Else
                 For i = 0 To UBound(data_line)
@@ -554,26 +554,26 @@ Partial Public Class Form1
                 Load_Status = False
             Else
                 Load_Status = True
-                ' Row 4 carries the live settings: columns 0 to 13 (&HD) go to Udata, and columns
+                ' Row 4 carries the live settings: columns 0 to 13 go to Udata, and columns
                 ' 14 to 44 go to Eq_Gain(0) through Eq_Gain(30).
-                For i = 0 To &HD
+                For i = 0 To 13
                     Udata(i) = Load_data_matrix(4, i)
                 Next
                 ' Udata(8) picks the gain source. The value 5 takes the 31 gains stored in the
                 ' file; other values take the matching row of Eq_preset_gain, whose first index
                 ' runs 0 to 4.
-                If Udata(&H8) = &H5 Then
-                    For i = 0 To &H1E
-                        ' The column is &HD + i + 1, so Eq_Gain(0) reads column 14 and Eq_Gain(30)
+                If Udata(8) = 5 Then
+                    For i = 0 To 30
+                        ' The column is 14 + i, so Eq_Gain(0) reads column 14 and Eq_Gain(30)
                         ' reads column 44, the last data column.
-                        Eq_Gain(i) = Load_data_matrix(4, &HD + i + 1)
+                        Eq_Gain(i) = Load_data_matrix(4, 14 + i)
                         ' The backup is set equal to the new gain, so both arrays start from the
                         ' loaded values.
                         Eq_Gain_Backup(i) = Eq_Gain(i)
                     Next
                 Else
-                    For i = 0 To &H1E
-                        Eq_Gain(i) = Eq_preset_gain(Udata(&H8), i)
+                    For i = 0 To 30
+                        Eq_Gain(i) = Eq_preset_gain(Udata(8), i)
                         Eq_Gain_Backup(i) = Eq_Gain(i)
                     Next
                 End If
@@ -623,8 +623,8 @@ Partial Public Class Form1
         If SaveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
             For i = 0 To 4
                 check_sum = 0
-                ' &H2C is 44, so columns 0 to 44 give the 45 data bytes the loader expects.
-                For j = 0 To &H2C
+                ' Columns 0 to 44 give the 45 data bytes the loader expects.
+                For j = 0 To 44
                     check_sum = check_sum + Load_data_matrix(i, j)
                     ' Hex writes uppercase digits without leading zeros, so a byte of 5 is written
                     ' as 5, which the loader's Val parse reads back as the same value.
@@ -676,7 +676,7 @@ Partial Public Class Form1
                     ' m counts the bytes placed in the current report, 0 to 3. It is reset for
                     ' each row so every row's first report starts at column 0.
                     m = 0
-                    For j = 0 To &H2C
+                    For j = 0 To 44
                         ' A report goes out only when its fourth byte is placed. Columns 0 to 3
                         ' travel with byte 1 = 0, columns 4 to 7 with byte 1 = 4, and so on up to
                         ' columns 40 to 43, giving eleven full reports per row.
@@ -695,7 +695,7 @@ Partial Public Class Form1
                                 output_report(7) = Load_data_matrix(i, j)
                                 m = 0
                                 Try
-                                    ExchangeOutputReports(output_report, &H8)
+                                    ExchangeOutputReports(output_report, 8)
                                 Catch eO As Exception
                                     ' A failed exchange only sets Port_Err through
                                     ' Serial_Port_Error; the loop carries on with the next bytes.
@@ -715,10 +715,10 @@ Partial Public Class Form1
                         ' columns 0 to 13 go to Udata, and columns 14 to 44 go to Eq_Gain(0)
                         ' through Eq_Gain(30).
                         If i = 4 Then
-                            If j <= &HD Then
+                            If j <= 13 Then
                                 Udata(j) = Load_data_matrix(i, j)
                             Else
-                                Eq_Gain(j - &HD - 1) = Load_data_matrix(i, j)
+                                Eq_Gain(j - 14) = Load_data_matrix(i, j)
                             End If
                         End If
                     Next
@@ -736,7 +736,7 @@ Partial Public Class Form1
                             output_report(5) = 0
                         End If
                         Try
-                            ExchangeOutputReports(output_report, &H8)
+                            ExchangeOutputReports(output_report, 8)
                         Catch eO As Exception
                             Serial_Port_Error()
                         End Try

@@ -62,7 +62,7 @@ Partial Public Class Form1
 
                     If ReportIndex > 8 Then
                         For i = 1 To 8
-                            Udata(13 - ReportIndex + 1) = readBuffer(i)
+                            Udata(14 - ReportIndex) = readBuffer(i)
                             ReportIndex = ReportIndex - 1
                         Next
                     Else
@@ -70,7 +70,7 @@ Partial Public Class Form1
                         ' inside does not shorten the loop. Buffer bytes past the remaining count
                         ' are ignored.
                         For i = 1 To ReportIndex
-                            Udata(13 - ReportIndex + 1) = readBuffer(i)
+                            Udata(14 - ReportIndex) = readBuffer(i)
                             ReportIndex = ReportIndex - 1
                         Next
 
@@ -108,7 +108,7 @@ Partial Public Class Form1
                     If ReportIndex > 8 Then
                         ReportTemp = ReportIndex
                         For i = 1 To 8
-                            Load_data_matrix(SaveBank, 46 - 1 - ReportTemp) = readBuffer(i)
+                            Load_data_matrix(SaveBank, 45 - ReportTemp) = readBuffer(i)
                             ReportTemp = ReportTemp - 1
                             ' Sent once per stored byte, 45 times per bank.
                             MyMarshalToForm("Set_ProgressBar_Value", "1")
@@ -119,7 +119,7 @@ Partial Public Class Form1
                     Else
                         ReportTemp = ReportIndex
                         For i = 1 To ReportIndex
-                            Load_data_matrix(SaveBank, 46 - 1 - ReportTemp) = readBuffer(i)
+                            Load_data_matrix(SaveBank, 45 - ReportTemp) = readBuffer(i)
                             ReportTemp = ReportTemp - 1
                             MyMarshalToForm("Set_ProgressBar_Value", "1")
                         Next
@@ -206,7 +206,7 @@ Partial Public Class Form1
                         If readBuffer(3) = M_Command.READ_MEM_BANK Then
                             Save_Data_Bank_N = True
                             SaveBank = readBuffer(4)
-                            ReportIndex = 46 - 1
+                            ReportIndex = 45
                             If SaveBank = 0 Then
                                 MyMarshalToForm("Display_ProgressBar", "")
                             End If
