@@ -24,7 +24,7 @@ Partial Public Class Form1
 
             Else
                 ' New entries are prepended, so the newest line is always at the top of the log.
-                TextBox_Debug.Text = "TX: " + Hex(OutPutReport(0)) + " " + Hex(OutPutReport(1)) + " " + Hex((OutPutReport(2))) + " " + (vbNewLine) + TextBox_Debug.Text
+                TextBox_Debug.Text = "TX: " + Hex(OutPutReport(0)) + " " + Hex(OutPutReport(1)) + " " + Hex(OutPutReport(2)) + " " + vbNewLine + TextBox_Debug.Text
             End If
         End If
 
@@ -45,7 +45,7 @@ Partial Public Class Form1
         Function_Key = False
         Sleep(150)
         If DEBUG_EN = True Then
-            TextBox_Debug.Text = "TX: " + Hex(OutPutReport(0)) + " " + Hex(OutPutReport(1)) + " " + Hex((OutPutReport(2))) + " " + Hex((OutPutReport(3))) + " " + Hex((OutPutReport(4))) + (vbNewLine) + TextBox_Debug.Text
+            TextBox_Debug.Text = "TX: " + Hex(OutPutReport(0)) + " " + Hex(OutPutReport(1)) + " " + Hex(OutPutReport(2)) + " " + Hex(OutPutReport(3)) + " " + Hex(OutPutReport(4)) + vbNewLine + TextBox_Debug.Text
         End If
 
     End Sub

@@ -330,9 +330,9 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub LoadToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LoadToolStripMenuItem.Click
 
-        Dim data_col As Object()
+        Dim data_col As String()
         Dim i As Integer, j As Integer
-        Dim data_line() As Object
+        Dim data_line() As String
         Dim parser_err As Boolean
 
         ' Built-in gain curves: five rows of 31 bands. Row Udata(8) is used whenever Udata(8) is
@@ -835,9 +835,6 @@ Partial Public Class Form1
     ''' the counter to 1, so later ticks send nothing more until the counter is back at zero.
     ''' </summary>
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
-
-
-        Dim recvData(&H100) As Byte
 
         If Port_Ready = False Then Exit Sub
         Sleep(50)

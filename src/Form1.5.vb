@@ -143,10 +143,8 @@ Partial Public Class Form1
             ' to check for the mouse and keyboard.
             u = MyCapabilities.UsagePage * 256 + MyCapabilities.Usage
 
-            ' The S suffix makes each literal a Short. Convert.ToInt32 widens it so it compares
-            ' with the Integer u.
-            If u = Convert.ToInt32(&H102S) Then Temp = "mouse"
-            If u = Convert.ToInt32(&H106S) Then Temp = "keyboard"
+            If u = &H102 Then Temp = "mouse"
+            If u = &H106 Then Temp = "keyboard"
 
             Return Temp
         Catch ex As Exception
@@ -550,13 +548,12 @@ Partial Public Class Form1
         ' Each call consumes one expected report from ReportInCounter and starts one background
         ' read. A counter of 3 gives reads on the next three calls, and the fourth call does
         ' nothing until the counter is raised again.
-        Dim MakeUsbAccess() As Byte = Nothing
         ' The buffer starts as Nothing. Array.Resize then creates it at InputReportByteLength
         ' bytes, all zero.
         Dim inputReportBuffer() As Byte = Nothing
-        ' Copy is passed ByRef as InputReportRead's success flag. With BeginInvoke, ByRef results
+        ' This is passed ByRef as InputReportRead's success flag. With BeginInvoke, ByRef results
         ' come back through EndInvoke, not through this local.
-        Dim Copy As Boolean
+        Dim success As Boolean
 
 
         Try
@@ -565,7 +562,7 @@ Partial Public Class Form1
                 ' yes
                 ReportInCounter = ReportInCounter - 1
 
-                Copy = False
+                success = False
                 ' Make Input Report--
                 ' ***
                 ' Windows Me, 98, and 98 Gold: Input reports are obtained by
@@ -588,7 +585,7 @@ Partial Public Class Form1
                     asyncDelegate = New ReadInputReportDelegate(AddressOf Me.InputReportRead)
 
                     ' Start the read on another thread; GetInputReportData is called when it completes.
-                    readReady = asyncDelegate.BeginInvoke(hidHandle, readHandle, writeHandle, myDeviceDetected, inputReportBuffer, Copy, AddressOf Me.GetInputReportData, asyncDelegate)
+                    readReady = asyncDelegate.BeginInvoke(hidHandle, readHandle, writeHandle, myDeviceDetected, inputReportBuffer, success, AddressOf Me.GetInputReportData, asyncDelegate)
 
                 End If
 
@@ -616,13 +613,12 @@ Partial Public Class Form1
     '''</summary>
     Private Sub ExchangeOutputReports(ByVal val_command() As Byte, ByVal val_counter As Byte)
 
-        Dim DebugString As [String]
+        Dim DebugString As String
         Dim Index As Integer
 
         ' The buffer is created at the full OutputReportByteLength, so every report written has
         ' the length the device declares, with unused bytes left zero.
         Dim outputReportBuffer() As Byte = Nothing
-        Dim inputReportBuffer() As Byte = Nothing
 
         Dim success As Boolean
         ' Both readHandle and writeHandle must be valid. If either is invalid, nothing is written
