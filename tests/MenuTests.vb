@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 Imports Xunit
 
-''' <summary>The menu jobs, with their message boxes and file dialogs answered as a user does.</summary>
+''' <summary>The menu commands, with their message boxes and file dialogs answered as a user does.</summary>
 Public Class MenuTests
     ''' <summary>Five lines of 45 hex bytes and the low byte of their sum, CRLF between lines.</summary>
     Shared Function SettingsFile(ByVal rows As Byte()()) As String

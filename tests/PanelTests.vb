@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 Imports Xunit
 
-''' <summary>The control panel jobs; what the unit holds is read back by a fresh start.</summary>
+''' <summary>The control panel's settings; what the unit holds is read back by a fresh start.</summary>
 Public Class PanelTests
     <Fact>
     Sub Volume_SlidersAndButtonsSendBothLevels()

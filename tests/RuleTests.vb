@@ -2,7 +2,7 @@ Imports System.Reflection
 Imports System.Windows.Forms
 Imports Xunit
 
-''' <summary>The rules the jobs rest on, worked on a window that is made but not started.</summary>
+''' <summary>The rules the panel and the menus rest on, worked on a window that is made but not started.</summary>
 Public Class RuleTests
     Shared Function Run(ByVal f As Object, ByVal name As String, ParamArray args() As Object) As Object
         Return f.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(f, args)
